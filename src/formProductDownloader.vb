@@ -166,6 +166,11 @@ Public Class formProductDownloader
         End If
     End Sub
 
+    Private Sub llblEmail_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles llblEmail.LinkClicked
+        'Open the email link in the mail program.
+        Process.Start(e.Link.LinkData.ToString)
+    End Sub
+
     Private Function PD_JSON_Get(ByVal TaskURL As String, ByRef ResponseText As String) As Boolean
         'Run the requested TASK and return the resulting JSON string.
         PD_JSON_Get = True
