@@ -112,13 +112,22 @@ Public Class formProductDownloader
             Select Case PSInstallFileInfoArray(0)
                 Case PSJSON_Success
                     InstallFileFQPN = tboxDestinationFolder.Text & "\" & Path.GetFileName(PSInstallFileInfoArray(1))
-                    Dim fs As FileStream = New FileStream(InstallFileFQPN, FileMode.Create, FileAccess.Write)
-                    InstallFileStream.CopyTo(fs)
-                    fs.Flush()
-                    fs.Close()
-                    fs.Dispose()
-                    IsSuccess = True
-                    tboxMessage.Lines = {"Success!", "", "InstallFile: " & InstallFileFQPN}
+                    Dim fs As FileStream = Nothing
+                    Try
+                        fs = New FileStream(InstallFileFQPN, FileMode.Create, FileAccess.Write)
+                        InstallFileStream.CopyTo(fs)
+                        fs.Flush()
+                        IsSuccess = True
+                        tboxMessage.Lines = {"Success!", "", "InstallFile: " & InstallFileFQPN}
+                    Catch ex As Exception
+                        tboxMessage.Lines = {"Error: " & ex.Message, "", "Make corrections, try again if a possible intermittent issue, or contact ObreRa."}
+                    Finally
+                        If fs IsNot Nothing Then
+                            fs.Close()
+                            fs.Dispose()
+                        End If
+                        InstallFileStream.Close()
+                    End Try
                     ProductID = PSInstallFileInfoArray(2)
                 Case PSJSON_Warning
                     AccessCodeExpired = True
@@ -188,10 +197,11 @@ Public Class formProductDownloader
                 Dim ResponseStream As Stream = CType(HTTPrequest.GetResponse, HttpWebResponse).GetResponseStream
                 Dim HTTPreader As New StreamReader(ResponseStream)
                 ResponseText = Replace(HTTPreader.ReadToEnd, """", "")              'Remove the quotes
+                HTTPreader.Close()
             Catch ex As Exception
                 If LoopCount = 2 Then PD_JSON_Get = False
                 ResponseText = ex.Message
-                If InStr(UCase(ResponseText), "TIMEOUT") > 0 Then
+                If InStr(UCase(ResponseText), "TIMEOUT") > 0 Or InStr(UCase(ResponseText), "TIMED OUT") > 0 Then
                     psTimeOut = psTimeOut + 10000                                   'Just add another 10 seconds to the timeout
                 End If
                 Continue For
@@ -224,11 +234,12 @@ Public Class formProductDownloader
                 Else
                     Dim HTTPreader As New StreamReader(ResponseStream)
                     ResponseText = Replace(HTTPreader.ReadToEnd, """", "")
+                    HTTPreader.Close()
                 End If
             Catch ex As Exception
                 If LoopCount = 2 Then PD_JSON_GetStream = False
                 ResponseText = ex.Message
-                If InStr(UCase(ResponseText), "TIMEOUT") > 0 Then
+                If InStr(UCase(ResponseText), "TIMEOUT") > 0 Or InStr(UCase(ResponseText), "TIMED OUT") > 0 Then
                     psTimeOut = psTimeOut + 10000                                   'Just add another 10 seconds to the timeout
                 End If
                 Continue For
