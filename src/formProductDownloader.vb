@@ -194,7 +194,7 @@ Public Class formProductDownloader
                 HTTPrequest.Timeout = psTimeOut                                     'Set the current timeout value
                 HTTPrequest.AuthenticationLevel = AuthenticationLevel.None
 
-                Dim ResponseStream As Stream = CType(HTTPrequest.GetResponse, HttpWebResponse).GetResponseStream
+                Dim ResponseStream As Stream = HTTPrequest.GetResponse.GetResponseStream
                 Dim HTTPreader As New StreamReader(ResponseStream)
                 ResponseText = Replace(HTTPreader.ReadToEnd, """", "")              'Remove the quotes
                 HTTPreader.Close()
