@@ -124,7 +124,6 @@ Public Class formProductDownloader
                     Finally
                         If fs IsNot Nothing Then
                             fs.Close()
-                            fs.Dispose()
                         End If
                         InstallFileStream.Close()
                     End Try
